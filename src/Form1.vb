@@ -266,7 +266,7 @@ Public Class Form1
                         If c.Series(i - 1).Points.Count > myEnumResult.PointIndex Then
 
                             Dim col As Double = c.Series(i - 1).Points.Item(myEnumResult.PointIndex).YValues(0)
-                            Dim cola As Double = (col / setting_items(i - 1).gain) - setting_items(i - 1).offset
+                            Dim cola As Double = (col - setting_items(i - 1).offset) / setting_items(i - 1).gain
 
                             Chart1.Series(header_items(i)).ToolTip = header_items(i) & "(" & oldValue & "," & cola & ")"
 
