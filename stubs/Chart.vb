@@ -121,8 +121,9 @@ Namespace System.Windows.Forms.DataVisualization.Charting
             Dim values = ScaleView.Chart.Series.SelectMany(Function(s) s.Points).
                 Select(Function(p) If(IsX, p.XValue, p.YValues(0))).ToList()
             If values.Count = 0 Then Return {0, 1}
-            If values.Min() = values.Max() Then Return {values.Min() - 1, values.Max() + 1}
-            Return {values.Min(), values.Max()}
+            Dim low = values.Min(), high = values.Max()
+            If low = high Then Return {low - 1, high + 1}
+            Return {low, high}
         End Function
 
         Friend Function ToPixel(value As Double, view As Double(), area As Rectangle) As Single
@@ -150,7 +151,7 @@ Namespace System.Windows.Forms.DataVisualization.Charting
 
         Public Sub SetCursorPosition(position As Double)
             Me.Position = position
-            Axis.ScaleView.Chart?.Invalidate()
+            Axis.ScaleView.Chart.Invalidate()
         End Sub
 
         ' A mouse press at pixel a let go at pixel b: a click places the cursor, a drag zooms.
@@ -326,6 +327,12 @@ Namespace System.Windows.Forms.DataVisualization.Charting
                 TipText = text
                 If text = "" Then Tip.Hide(Me) Else Tip.Show(text, Me, e.X + 12, e.Y + 12)
             End If
+        End Sub
+
+        Protected Overrides Sub OnMouseLeave(e As EventArgs)
+            MyBase.OnMouseLeave(e)
+            TipText = ""
+            Tip.Hide(Me)
         End Sub
 
         Protected Overrides Sub OnMouseUp(e As MouseEventArgs)
