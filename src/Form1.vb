@@ -31,7 +31,7 @@ Public Class Form1
     Dim trigger As Integer
 
     ''' <summary>
-    ''' Both arrays have indices 0 to 10, so at most 11 signals fit. Slot i - 1 belongs to header
+    ''' Both arrays are sized to the signal count of each loaded file. Slot i - 1 belongs to header
     ''' column i.
     ''' </summary>
     Dim setting_items(10) As signal_setting
@@ -62,30 +62,36 @@ Public Class Form1
     Private Sub load_data(ByVal filename As String)
         Dim file_content As String
         Dim i As Integer
+        Dim valid_rows As Integer
         ' If the file is missing, nothing changes and the previous data stays on screen.
         If System.IO.File.Exists(filename) Then
-            Dim stream_reader As New IO.StreamReader(filename)
+            Using stream_reader As New IO.StreamReader(filename)
 
 
-            file_content = stream_reader.ReadLine()
-
-
-            ' An optional first line of the form "trigger=N" supplies the trigger. The header then
-            ' follows on the next line.
-            If file_content.Contains("trigger=") Then
-                file_content = file_content.Replace("trigger=", "")
-                trigger = CInt(file_content)
                 file_content = stream_reader.ReadLine()
-            End If
 
-            header_items = file_content.Split(",")
-            ' The first field of each row is time and the last is an extra trailing field, so data
-            ' columns run from 1 to header_count. For example, the header "t,a,b," splits into 4
-            ' fields, giving 2 signals.
-            header_count = header_items.Length - 2
-            If header_count > 0 Then data_loaded = True
-            file_content = stream_reader.ReadToEnd
-            stream_reader.Close()
+
+                ' An optional first line of the form "trigger=N" supplies the trigger; without it there
+                ' is none. The header then follows on the next line.
+                If file_content.Contains("trigger=") Then
+                    file_content = file_content.Replace("trigger=", "")
+                    trigger = CInt(file_content)
+                    file_content = stream_reader.ReadLine()
+                Else
+                    trigger = 0
+                End If
+
+                header_items = file_content.Split(",")
+                ' The first field of each row is time and the last is an extra trailing field, so data
+                ' columns run from 1 to header_count. For example, the header "t,a,b," splits into 4
+                ' fields, giving 2 signals.
+                header_count = header_items.Length - 2
+                ReDim Preserve setting_items(header_count - 1)
+                ReDim Preserve signal_stat(header_count - 1)
+                If header_count > 0 Then data_loaded = True
+                file_content = stream_reader.ReadToEnd
+                stream_reader.Close()
+            End Using
             ' Rows are split on Cr only, so with Cr Lf line ends each later row begins with the
             ' Lf.
             line_items = file_content.Split(ControlChars.Cr)
@@ -119,6 +125,7 @@ Public Class Form1
             For i = 0 To line_items.Length - 1
                 Dim s() As String
                 s = line_items(i).Split(",")
+                If (s.Length - 2) = header_count Then valid_rows += 1
 
                 For j As Integer = 1 To header_count
                     ' Only rows with exactly as many fields as the header count toward the
@@ -141,7 +148,7 @@ Public Class Form1
             Next
 
             For j As Integer = 1 To header_count
-                signal_stat(j - 1).average = signal_stat(j - 1).max / i + 1
+                signal_stat(j - 1).average = signal_stat(j - 1).sum / valid_rows
             Next
 
             ' offset_time becomes the smallest time among the valid rows. Plotted X values are

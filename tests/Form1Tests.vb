@@ -113,6 +113,9 @@ Public Class Form1Tests
         Assert.Equal({0.0, 1, 2}, Xs("a"))
         Assert.Equal({-5.0, -3, 4}, Ys("b"))
         Assert.Equal({"a", "b"}, Form.ComboBox1.Items.Cast(Of String))
+        Load("t,a,b,c,d,e,f,g,h,i,j,k,l,", "0,1,2,3,4,5,6,7,8,9,10,11,12,")
+        Assert.Equal(12, Form.Chart1.Series.Count)
+        Assert.Equal({12.0}, Ys("l"))
     End Sub
 
     <Fact>
@@ -121,6 +124,9 @@ Public Class Form1Tests
         Load("trigger=10", "t,a,b,", "5,10,2,", "6,20,3,")
         Assert.Equal({4.0, 4}, Xs("Trigger"))
         Assert.Equal({0.0, 20}, Ys("Trigger"))
+        ' The next file without a trigger line has no marker.
+        Load("t,a,b,", "5,10,2,")
+        Assert.DoesNotContain(Form.Chart1.Series, Function(s) s.Name = "Trigger")
     End Sub
 
     <Fact>
