@@ -256,28 +256,28 @@ Public Class Form1
         Try
 
             Dim c As DataVisualization.Charting.Chart = DirectCast(sender, DataVisualization.Charting.Chart)
-            Dim myEnumResult As DataVisualization.Charting.HitTestResult = c.HitTest(e.X, e.Y)
-            Dim oldValue As Integer = Convert.ToInt32(Chart1.ChartAreas(0).AxisX.PixelPositionToValue(e.X))
+            Dim hit_result As DataVisualization.Charting.HitTestResult = c.HitTest(e.X, e.Y)
+            Dim x_value As Integer = Convert.ToInt32(Chart1.ChartAreas(0).AxisX.PixelPositionToValue(e.X))
 
-            TextBox8.Text = oldValue
+            TextBox8.Text = x_value
 
             ' Any exception raised while reading the point is caught below, and the boxes keep
             ' their previous text.
-            If myEnumResult.ChartElementType = DataVisualization.Charting.ChartElementType.DataPoint And myEnumResult.PointIndex <> -1 Then
+            If hit_result.ChartElementType = DataVisualization.Charting.ChartElementType.DataPoint And hit_result.PointIndex <> -1 Then
                 For i As Integer = 1 To header_count
                     If ComboBox1.Text = header_items(i) Then
 
 
                         ' The hit point can come from a series with more points than the selected
                         ' one, so the index is checked before it is used.
-                        If c.Series(i - 1).Points.Count > myEnumResult.PointIndex Then
+                        If c.Series(i - 1).Points.Count > hit_result.PointIndex Then
 
-                            Dim col As Double = c.Series(i - 1).Points.Item(myEnumResult.PointIndex).YValues(0)
-                            Dim cola As Double = (col - setting_items(i - 1).offset) / setting_items(i - 1).gain
+                            Dim plotted_value As Double = c.Series(i - 1).Points.Item(hit_result.PointIndex).YValues(0)
+                            Dim raw_value As Double = (plotted_value - setting_items(i - 1).offset) / setting_items(i - 1).gain
 
-                            Chart1.Series(header_items(i)).ToolTip = header_items(i) & "(" & oldValue & "," & cola & ")"
+                            Chart1.Series(header_items(i)).ToolTip = header_items(i) & "(" & x_value & "," & raw_value & ")"
 
-                            TextBox9.Text = cola
+                            TextBox9.Text = raw_value
                         End If
                     End If
                 Next
