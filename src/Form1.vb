@@ -327,7 +327,7 @@ Public Class Form1
 
     Private Sub TextBox2_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox2.KeyPress
         ' Enter applies the value at once, without waiting for focus to leave the box.
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             TextBox2_Validated(Nothing, e)
         End If
     End Sub
@@ -352,7 +352,7 @@ Public Class Form1
     End Sub
 
     Private Sub TextBox3_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox3.KeyPress
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             TextBox3_Validated(Nothing, e)
         End If
     End Sub
@@ -373,7 +373,7 @@ Public Class Form1
     End Sub
 
     Private Sub TextBox4_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox4.KeyPress, TextBox8.KeyPress, TextBox9.KeyPress
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             TextBox4_Validated(Nothing, e)
         End If
     End Sub
@@ -390,7 +390,7 @@ Public Class Form1
     End Sub
 
     Private Sub TextBox7_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox7.KeyPress
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             TextBox7_Validated(Nothing, e)
         End If
     End Sub
@@ -413,7 +413,7 @@ Public Class Form1
     End Sub
 
     Private Sub TextBox6_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox6.KeyPress
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             TextBox6_Validated(Nothing, e)
         End If
     End Sub
@@ -435,7 +435,7 @@ Public Class Form1
     End Sub
 
     Private Sub TextBox5_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles TextBox5.KeyPress
-        If e.KeyChar = Chr(13) Then
+        If e.KeyChar = ControlChars.Cr Then
             TextBox5_Validated(Nothing, e)
         End If
     End Sub

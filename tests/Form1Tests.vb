@@ -36,7 +36,7 @@ Public Class Form1Tests
 
     Private Sub Type(box As TextBox, text As String)
         box.Text = text
-        Run(box.Name & "_KeyPress", box, New KeyPressEventArgs(Chr(13)))
+        Run(box.Name & "_KeyPress", box, New KeyPressEventArgs(ControlChars.Cr))
     End Sub
 
     Private Function Ys(series As String) As Double()
